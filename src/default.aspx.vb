@@ -3,7 +3,7 @@ Imports System.Web.UI.WebControls
 Imports Telerik.Web.UI
 Imports Passwordstate
 
-Partial Class admin_accountdiscovery_default
+Partial Public Class admin_accountdiscovery_default
     Inherits System.Web.UI.Page
 
     Protected WithEvents litHead As System.Web.UI.WebControls.Literal
