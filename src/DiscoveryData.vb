@@ -1,12 +1,11 @@
-' Loads and saves App_Data/Discovery.xml, which keeps the discovery jobs and the grid settings.
 Public Class DiscoveryData
 
     Private Shared ReadOnly FilePath As String = HttpRuntime.AppDomainAppPath & "App_Data/Discovery.xml"
 
     Public Shared Function Load() As DataSet
         Dim data As New DataSet("Discovery")
-        AddTable(data, "DiscoveryJobs", "DiscoveryJobID", "JobName", "Size", "NextRun", "Status", "JobType")
-        AddTable(data, "GridSettings", "GridName", "ScreenResolution", "PageSize")
+        AddTable(data, "DiscoveryJobs", 1, "DiscoveryJobID", "JobName", "Size", "NextRun", "Status", "JobType")
+        AddTable(data, "GridSettings", 2, "GridName", "ScreenResolution", "PageSize")
         If File.Exists(FilePath) Then data.ReadXml(FilePath)
         Return data
     End Function
@@ -16,16 +15,12 @@ Public Class DiscoveryData
         data.WriteXml(FilePath)
     End Sub
 
-    ' The first row whose leading columns hold the values, in order, or Nothing.
-    Public Shared Function FindRow(ByVal table As DataTable, ByVal ParamArray values As String()) As DataRow
-        Return table.Rows.Cast(Of DataRow)().FirstOrDefault(Function(row) Enumerable.Range(0, values.Length).All(Function(i) row(i).ToString() = values(i)))
-    End Function
-
-    Private Shared Sub AddTable(ByVal data As DataSet, ByVal name As String, ByVal ParamArray columns As String())
+    Private Shared Sub AddTable(ByVal data As DataSet, ByVal name As String, ByVal keys As Integer, ByVal ParamArray columns As String())
         Dim table As DataTable = data.Tables.Add(name)
         For Each column As String In columns
             table.Columns.Add(column).ColumnMapping = MappingType.Attribute
         Next
+        table.PrimaryKey = table.Columns.Cast(Of DataColumn)().Take(keys).ToArray()
     End Sub
 
 End Class

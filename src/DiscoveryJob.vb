@@ -1,17 +1,12 @@
-' The discovery jobs in the data file, as the discovery-jobs page reads and changes them.
 Public Class DiscoveryJob
 
     Public Shared Function QueryDiscoveryJobs_SecurityAdmin(ByVal filter As String) As DataTable
-        Dim jobs As DataTable = DiscoveryData.Load().Tables("DiscoveryJobs")
-        For Each job As DataRow In jobs.Select()
-            If Not job("JobName").ToString().Contains(filter) Then jobs.Rows.Remove(job)
-        Next
-        Return jobs
+        Return DiscoveryData.Load().Tables("DiscoveryJobs")
     End Function
 
     ' The discovery service runs a job once its next run has come.
     Public Shared Sub RunDiscoveryJobNow(ByVal jobID As String, ByVal status As String)
-        If status = "Enabled" Then Change(jobID, Sub(job) job("NextRun") = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"))
+        If status = "Enabled" Then Change(jobID, Sub(job) job("NextRun") = Now.ToString())
     End Sub
 
     Public Shared Sub ToggleDiscoveryJob(ByVal jobID As String, ByVal name As String, ByVal size As String)
@@ -24,7 +19,7 @@ Public Class DiscoveryJob
 
     Private Shared Sub Change(ByVal jobID As String, ByVal action As Action(Of DataRow))
         Dim data As DataSet = DiscoveryData.Load()
-        Dim job As DataRow = DiscoveryData.FindRow(data.Tables("DiscoveryJobs"), jobID)
+        Dim job As DataRow = data.Tables("DiscoveryJobs").Rows.Find(jobID)
         If job Is Nothing Then Return
         action(job)
         DiscoveryData.Save(data)

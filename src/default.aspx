@@ -3,28 +3,25 @@
 <!DOCTYPE html>
 <html>
 <head id="Head1" runat="server">
-<title>Discovery Jobs</title>
 <asp:Literal ID="litHead" runat="server" />
 <telerik:RadCodeBlock ID="RadCodeBlock1" runat="server"><script>function displayPopupMessage(message) { alert(message); }</script></telerik:RadCodeBlock>
 </head>
 <body>
 <form id="form1" runat="server">
 <telerik:RadScriptManager ID="RadScriptManager1" runat="server" />
-<telerik:RadAjaxManager ID="RadAjaxManager1" runat="server" />
 <asp:Timer ID="Timer1" runat="server" Interval="60000" />
-<h1><asp:Image ID="Image2" runat="server" />Discovery Jobs</h1>
+<h1>Discovery Jobs</h1>
 <telerik:RadAjaxPanel ID="MainPanel" runat="server">
 <div id="GridActions" runat="server">
 <telerik:RadComboBox ID="GridActionsComboBox" runat="server" AutoPostBack="true">
 <asp:ListItem>Grid Layout Actions...</asp:ListItem>
 <asp:ListItem>10</asp:ListItem>
 <asp:ListItem>25</asp:ListItem>
-<asp:ListItem>50</asp:ListItem>
 <asp:ListItem Text="All" Value="0" />
 <asp:ListItem>Save</asp:ListItem>
 </telerik:RadComboBox>
 </div>
-<telerik:RadGrid ID="RadGrid1" runat="server" AutoGenerateColumns="false" AllowPaging="true">
+<telerik:RadGrid ID="RadGrid1" runat="server" AutoGenerateColumns="false">
 <Columns>
 <asp:TemplateField HeaderText="Name"><ItemTemplate>
 <asp:LinkButton runat="server" Text='<%# Eval("JobName") %>' CommandName="EditDiscoveryJob" CommandArgument='<%# String.Concat(Eval("DiscoveryJobID"), "¿", Eval("JobType")) %>' />

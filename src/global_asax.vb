@@ -1,4 +1,4 @@
-' The application class that the page names; the site has no Global.asax.
+' The page names this application class; the site has no Global.asax.
 Namespace ASP
 
     Public Class global_asax

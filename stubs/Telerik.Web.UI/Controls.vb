@@ -1,4 +1,4 @@
-' A stand-in for the commercial control suite, which no registry serves, on ASP.NET's own controls.
+' A stand-in for a commercial control suite that no registry serves, on ASP.NET's controls.
 
 Public Class RadCodeBlock
     Inherits Control
@@ -29,7 +29,7 @@ Public Class RadComboBox
         RaiseEvent SelectedIndexChanged(Me, New RadComboBoxSelectedIndexChangedEventArgs())
     End Sub
 
-    ' Mono renders a disabled list with a class alone, which leaves it usable.
+    ' Mono marks a disabled list with a class alone, which leaves it usable.
     Protected Overrides Sub AddAttributesToRender(ByVal writer As HtmlTextWriter)
         MyBase.AddAttributesToRender(writer)
         If Not Enabled Then writer.AddAttribute(HtmlTextWriterAttribute.Disabled, "disabled")
@@ -113,7 +113,6 @@ Public Class RadMenu
 
     Public Event ItemClick As EventHandler(Of RadMenuEventArgs)
 
-    ' An item's click bubbles up to here.
     Protected Overrides Function OnBubbleEvent(ByVal source As Object, ByVal args As EventArgs) As Boolean
         RaiseEvent ItemClick(Me, New RadMenuEventArgs With {.Item = source})
         Return True
