@@ -11,5 +11,5 @@ fastcgi_pass 127.0.0.1:$((PORT + 1)); } } }" > $tmp/nginx.conf
 fastcgi-mono-server4 /applications=/:$SITE /socket=tcp:127.0.0.1:$((PORT + 1)) &
 fastcgi=$!
 nginx -c $tmp/nginx.conf &
-trap "kill $fastcgi \$!; rm -r $tmp" EXIT
+trap "kill $fastcgi \$!; wait; rm -r $tmp" EXIT
 wait

@@ -1,4 +1,4 @@
-' The page names this application class; the site has no Global.asax.
+' Named by the page; the site has no Global.asax.
 Namespace ASP
 
     Public Class global_asax
