@@ -111,14 +111,14 @@ Partial Public Class admin_accountdiscovery_default
 
 
         Dim scriptBlock As String = "displayPopupMessage('Grid Settings Successfully Saved.');"
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", scriptBlock.ToString(), True)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", scriptBlock, True)
 
     End Sub
 
     Protected Sub RadMenu1_ItemClick(ByVal sender As Object, ByVal e As Telerik.Web.UI.RadMenuEventArgs)
 
         ' The value must hold at least six "¿"-separated fields. Field 3 is not read here.
-        Dim splitArray As String() = e.Item.Value.ToString().Split("¿")
+        Dim splitArray As String() = e.Item.Value.Split("¿")
 
         Dim jobID As String = splitArray(0)
         Dim name As String = splitArray(1)
